@@ -65,7 +65,6 @@ Partial Class Pharmacy_StoreRequisition
                                 _genFun.RunScript(Me, "ShowError('Warning','No Data Found for Search Criteria');", False)
                                 RptItemDetails.DataSource = dtPending.Select("", strOrderBy)
                                 RptItemDetails.DataBind()
-                                Exit Sub
                             Else
                                 RptItemDetails.DataSource = dtPending.Select("SRD_PRIORITY='Low'", strOrderBy)
                                 RptItemDetails.DataBind()
