@@ -18,7 +18,7 @@ setup() {
         su postgres -c "psql -qc \"CREATE ROLE storereq LOGIN PASSWORD 'storereq'\""
         su postgres -c "createdb -O storereq storereq"
     fi
-    PGPASSWORD=storereq psql -q -h 127.0.0.1 -U storereq storereq -f src/schema.sql
+    PGPASSWORD=storereq PGOPTIONS=--client-min-messages=warning psql -q -h 127.0.0.1 -U storereq storereq -f src/schema.sql
     mkdir -p "$RUN"
     cat > "$RUN/nginx.conf" <<CONF
 daemon off;
