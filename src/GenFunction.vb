@@ -8,9 +8,9 @@ Namespace Cylaza
             End If
         End Sub
 
-        ''' <summary>Runs the script in the browser after this response, full or partial postback alike.</summary>
+        ''' <summary>Runs the script in the browser after this response, full or partial postback alike. The ";" ends a script that lacks one, as the scripts run one after another in one block.</summary>
         Public Sub RunScript(ByVal pg As Page, ByVal sScript As String, ByVal bFlag As Boolean)
-            ScriptManager.RegisterStartupScript(pg, pg.GetType(), sScript, sScript, True)
+            ScriptManager.RegisterStartupScript(pg, pg.GetType(), sScript, sScript & ";", True)
         End Sub
 
         Public Function ConvertToDate(ByVal sDate As String, ByRef dtResult As Date, ByVal sFormat As String) As Boolean
