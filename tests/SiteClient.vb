@@ -1,10 +1,11 @@
 Imports Npgsql
 
-''' <summary>Drives the running site over HTTP as one browser session, and adds test rows to its database.</summary>
+''' <summary>Drives the running site over HTTP as one browser session of its own user, and adds that user's rows to the database.</summary>
 Public Class SiteClient
     Public Const Page As String = "StoreRequisition.aspx?Type="
     Public Const ConnectionString As String = "Host=127.0.0.1;Database=storereq;Username=storereq;Password=storereq;Pooling=false"
     Private ReadOnly _client As New HttpClient(New HttpClientHandler With {.AllowAutoRedirect = False}) With {.BaseAddress = New Uri("http://127.0.0.1:8080/")}
+    Public ReadOnly User As String = "U" & Guid.NewGuid().ToString("N").Substring(0, 8)
     Public Html As String
 
     Public Function Send(ByVal sUrl As String, Optional ByVal fields As Dictionary(Of String, String) = Nothing) As HttpResponseMessage
@@ -28,9 +29,11 @@ Public Class SiteClient
         Return Send(sUrl, fields)
     End Function
 
-    Public Sub SignIn(ByVal sUser As String, ByVal sHo As String, ByVal sOutlet As String, ByVal sIndentOutlet As String)
+    ''' <summary>Signs in through the stand-in at head office H1, outlet O1 and indent outlet I1, and opens the page.</summary>
+    Public Sub OpenAs(ByVal sType As String)
         Send("Login.aspx")
-        PostBack("Login.aspx", "UserCode", sUser, "HoCode", sHo, "OutletCode", sOutlet, "IndentOutletCode", sIndentOutlet)
+        PostBack("Login.aspx", "UserCode", User, "HoCode", "H1", "OutletCode", "O1", "IndentOutletCode", "I1")
+        Send(Page & sType)
     End Sub
 
     Public Function Text(ByVal sId As String) As String
@@ -41,9 +44,9 @@ Public Class SiteClient
         Return Regex.Match(Html, "id=""" & sId & """[^>]*value=""([^""]*)""").Groups(1).Value
     End Function
 
-    ''' <summary>The SR numbers of the list's rows, as shown.</summary>
+    ''' <summary>The numbers of the list's rows as shown, without the user's prefix that AddLine gives them.</summary>
     Public Function Rows() As String
-        Return String.Join(",", Regex.Matches(Html, "<tr><td>([^<]*)</td>").Cast(Of Match).Select(Function(m) m.Groups(1).Value))
+        Return String.Join(",", Regex.Matches(Html, "<tr><td>([^<]*)</td>").Cast(Of Match).Select(Function(m) m.Groups(1).Value.Replace(User & "-", "")))
     End Function
 
     Public Shared Sub Sql(ByVal sSql As String, ByVal ParamArray args() As Object)
@@ -56,8 +59,8 @@ Public Class SiteClient
         End Using
     End Sub
 
-    ''' <summary>Adds a requisition with one line, dated iDaysAgo days before today.</summary>
-    Public Shared Sub AddLine(ByVal sSrNo As String, ByVal iDaysAgo As Integer, ByVal sType As String, ByVal sHo As String, ByVal sOutlet As String, ByVal sUser As String, ByVal sPriority As String, Optional ByVal sStatus As String = "P")
-        Sql("INSERT INTO sr_hdr VALUES (@p0, current_date - @p1, @p2, @p3, @p4, @p5); INSERT INTO sr_dtl VALUES (@p0, 'Item', 1, @p6, @p7)", sSrNo, iDaysAgo, sType, sHo, sOutlet, sUser, sPriority, sStatus)
+    ''' <summary>Adds requisition User-iNo with one line, dated iDaysAgo days before today.</summary>
+    Public Sub AddLine(ByVal iNo As Integer, ByVal iDaysAgo As Integer, ByVal sPriority As String, Optional ByVal sType As String = "ST", Optional ByVal sOutlet As String = "O1", Optional ByVal sStatus As String = "P", Optional ByVal sHo As String = "H1", Optional ByVal sUser As String = Nothing)
+        Sql("INSERT INTO sr_hdr VALUES (@p0, current_date - @p1, @p2, @p3, @p4, @p5); INSERT INTO sr_dtl VALUES (@p0, 'Item', 1, @p6, @p7)", User & "-" & iNo, iDaysAgo, sType, sHo, sOutlet, If(sUser, User), sPriority, sStatus)
     End Sub
 End Class
