@@ -1,14 +1,18 @@
 #!/bin/bash
 # ./run.sh start: serve the page on http://127.0.0.1:8080/ until stopped.
-# ./run.sh test: start the site, run the tests against it, stop what it started.
+# ./run.sh test: start the site, run the tests against it (some in headless Chromium), stop what it started.
 set -e
 cd "$(dirname "$0")"
 ROOT=$PWD RUN=$PWD/.run PORT=8080 FCGI_PORT=9000
 
+need() { command -v "$1" >/dev/null || PKGS="$PKGS $2"; }
+
 setup() {
-    if ! command -v mono fastcgi-mono-server4 nginx pg_ctlcluster >/dev/null; then
+    need mono mono-devel; need fastcgi-mono-server4 mono-fastcgi-server4; need nginx nginx-light; need pg_ctlcluster postgresql
+    [ "$1" != test ] || need chromedriver "chromium chromium-driver"
+    if [ -n "$PKGS" ]; then
         apt-get update -qq
-        DEBIAN_FRONTEND=noninteractive apt-get install -y -qq mono-devel mono-fastcgi-server4 nginx-light postgresql >/dev/null
+        DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $PKGS >/dev/null
     fi
     dotnet build src/App.vbproj -v q -nologo
     dotnet build stubs/Stubs.vbproj -v q -nologo
@@ -60,6 +64,6 @@ stop() {
 
 case "$1" in
     start) setup; echo "Serving http://127.0.0.1:$PORT/StoreRequisition.aspx?Type=ST (Ctrl+C stops)"; wait $NGINX_PID ;;
-    test) setup; dotnet test tests/Tests.vbproj -nologo ;;
+    test) setup test; dotnet test tests/Tests.vbproj -nologo ;;
     *) echo "usage: $0 start|test" >&2; exit 2 ;;
 esac
