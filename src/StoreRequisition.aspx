@@ -1,12 +1,14 @@
 <%@ Page Title="Store Requisition" MasterPageFile="~/Site.master" AutoEventWireup="false" CodeBehind="StoreRequisition.aspx.vb" Inherits="Pharmacy_StoreRequisition" %>
 <asp:Content ContentPlaceHolderID="DoctorContentPlaceHolder" runat="server">
-    <asp:UpdatePanel ID="UpdatePanel1" runat="server">
+    <%-- The panel and the controls that post back through __doPostBack keep AutoID client ids: the UpdatePanel's script
+         finds them only under those, and only then makes their postbacks partial. --%>
+    <asp:UpdatePanel ID="UpdatePanel1" runat="server" ClientIDMode="AutoID">
         <ContentTemplate>
             From <input type="text" id="txtFromDate" runat="server" />
             To <input type="text" id="txtToDate" runat="server" />
             <asp:ImageButton ID="ImgPendingSearch" runat="server" ImageUrl="~/search.png" AlternateText="Search" />
-            <input type="button" id="btnRefresh" runat="server" value="Refresh" />
-            <input type="button" id="btnLoadSumm" runat="server" value="Load" style="display:none" />
+            <input type="button" id="btnRefresh" runat="server" ClientIDMode="AutoID" value="Refresh" />
+            <input type="button" id="btnLoadSumm" runat="server" ClientIDMode="AutoID" value="Load" style="display:none" />
             <input type="button" id="btSave" runat="server" ClientIDMode="Predictable" value="View" style="display:none" />
             <input type="hidden" id="hdnFilter" runat="server" />
             <input type="hidden" id="hdnView" runat="server" />
@@ -16,7 +18,7 @@
                 <a href="#" data-filter="L">Low <span id="divLowReq" runat="server">0</span></a>
                 <a href="#" data-filter="">Total <span id="divtotReq" runat="server">0</span></a>
             </div>
-            <asp:Repeater ID="RptItemDetails" runat="server">
+            <asp:Repeater ID="RptItemDetails" runat="server" ClientIDMode="AutoID">
                 <HeaderTemplate>
                     <table id="tblPending">
                         <thead>

@@ -23,7 +23,7 @@ function setPageNation() {
 
 $(document).on('click', '.counters a', function () {
     $('#hdnFilter').val($(this).data('filter'));
-    $('#btnLoadSumm').click();
+    $('#ctl00_DoctorContentPlaceHolder_btnLoadSumm').click();
     return false;
 });
 

@@ -54,9 +54,12 @@ Public Class BrowserTests
     <Fact>
     Public Sub PickerFillsTheDateAfterAPartialPostback()
         _site.AddLine(1, 1, "High")
+        _site.AddLine(2, 1, "Low")
         OpenAs("ST")
+        _drv.ExecuteScript("window.bNotReloaded = true")
         _drv.FindElement(By.CssSelector("a[data-filter=H]")).Click()
-        WaitFor("1", "$('#divtotReq').text() + ($.active || '')")
+        WaitFor("1", VisibleRows)
+        Assert.Equal(True, _drv.ExecuteScript("return window.bNotReloaded === true"))
         _drv.FindElement(By.Id("txtFromDate")).Click()
         _drv.FindElement(By.XPath("//div[@id='ui-datepicker-div']//a[text()='1']")).Click()
         WaitFor("01" & Date.Today.ToString("/MM/yyyy", Globalization.CultureInfo.InvariantCulture), "$('#txtFromDate').val()")

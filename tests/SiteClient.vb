@@ -36,12 +36,13 @@ Public Class SiteClient
         Send(Page & sType)
     End Sub
 
+    ''' <summary>The text of the control whose client id ends in sId.</summary>
     Public Function Text(ByVal sId As String) As String
-        Return Regex.Match(Html, "id=""" & sId & """[^>]*>([^<]*)<").Groups(1).Value
+        Return Regex.Match(Html, "id=""[^""]*" & sId & """[^>]*>([^<]*)<").Groups(1).Value
     End Function
 
     Public Function Value(ByVal sId As String) As String
-        Return Regex.Match(Html, "id=""" & sId & """[^>]*value=""([^""]*)""").Groups(1).Value
+        Return Regex.Match(Html, "id=""[^""]*" & sId & """[^>]*value=""([^""]*)""").Groups(1).Value
     End Function
 
     ''' <summary>The numbers of the list's rows as shown, without the user's prefix that AddLine gives them.</summary>
