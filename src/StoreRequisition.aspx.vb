@@ -45,7 +45,7 @@ Partial Class Pharmacy_StoreRequisition
             End If
 
             ' With no Type, dtPending stays the empty table created above, so nothing is bound and
-            ' the counters keep their previous text.
+            ' the counters keep their previous text, unless Refresh or a counter clears them below.
             If StrType <> "" Then
                 dtPending = New IndentBLL().GetStoreReqPendingList(StrType, Session("UserCode").ToString.Trim, Session("HoCode").ToString.Trim, Session("OutletCode").ToString.Trim, Frdt, tdt, "")
                 strOrderBy = "SR_NO ASC"
@@ -97,6 +97,14 @@ Partial Class Pharmacy_StoreRequisition
                 Else
                     CType(RptItemDetails.Controls(0).Controls(0).FindControl("lblHead"), HtmlControls.HtmlGenericControl).InnerText = "Pharmacy"
                 End If
+            ElseIf Request.Form("__EVENTTARGET") = Me.btnRefresh.UniqueID OrElse Request.Form("__EVENTTARGET") = Me.btnLoadSumm.UniqueID Then
+                ' Refresh and the counters clear what an earlier load left. A search shows its own rows,
+                ' or keeps them when its dates are wrong.
+                Me.divLowReq.InnerText = 0
+                Me.divHigReq.InnerText = 0
+                Me.divtotReq.InnerText = 0
+                RptItemDetails.DataSource = Nothing
+                RptItemDetails.DataBind()
             End If
 
         Catch ex As Exception

@@ -79,13 +79,17 @@ Public Class StoreRequisitionTests
     End Sub
 
     <Fact>
-    Public Sub RefreshShowsTheWholeListAgain()
+    Public Sub RefreshShowsTheWholeListAgainOrClearsIt()
         _site.AddLine(1, 1, "High")
         _site.AddLine(2, 1, "Low")
         _site.OpenAs("ST")
         Filter("L")
         _site.PostBack(Page & "ST", "__EVENTTARGET", "ctl00$DoctorContentPlaceHolder$btnRefresh")
         Assert.Equal("1,2", _site.Rows())
+        Sql("UPDATE sr_dtl SET srd_status = 'I' WHERE sr_no LIKE @p0", _site.User & "-%")
+        _site.PostBack(Page & "ST", "__EVENTTARGET", "ctl00$DoctorContentPlaceHolder$btnRefresh")
+        Assert.Equal("", _site.Rows())
+        Assert.Equal("0/0/0", Counters())
     End Sub
 
     <Fact>
