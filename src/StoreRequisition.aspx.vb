@@ -15,7 +15,8 @@ Partial Class Pharmacy_StoreRequisition
     Dim StrType As String
     ''' <summary>
     ''' Runs on every request, postbacks included, so the list is rebuilt before any button handler
-    ''' runs. The handlers then load it again.
+    ''' runs. The handlers then load it again. An Edit click is the exception: its row must stay the
+    ''' one clicked, whatever filter or search showed it.
     ''' </summary>
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         _genFun.CheckSession()
@@ -27,7 +28,9 @@ Partial Class Pharmacy_StoreRequisition
             Me.txtToDate.Value = Date.Now.Date.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
             Me.txtFromDate.Value = Date.Now.Date.AddDays(-7).ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
         End If
-        LoadStoreReqPendingList(Request.QueryString("Type"))
+        If Not Request.Form("__EVENTTARGET") Like Me.RptItemDetails.UniqueID & "*" Then
+            LoadStoreReqPendingList(Request.QueryString("Type"))
+        End If
         _genFun.RunScript(Me, "DrawPicker();", False)
     End Sub
     Private Sub LoadStoreReqPendingList(ByVal StrType As String, Optional ByVal sFilter As String = "")

@@ -116,7 +116,7 @@ Public Class StoreRequisitionTests
     End Sub
 
     <Fact>
-    Public Sub EditPutsTheSrNoInHdnViewAndClicksBtSave()
+    Public Sub EditPutsTheClickedRowsSrNoInHdnViewAndClicksBtSave()
         _site.AddLine(1, 1, "High")
         _site.AddLine(2, 1, "Low")
         _site.OpenAs("ST")
@@ -124,6 +124,9 @@ Public Class StoreRequisitionTests
         Assert.Equal(_site.User & "-2", _site.Value("hdnView"))
         Assert.Contains("id=""DoctorContentPlaceHolder_btSave""", _site.Html)
         Assert.Contains("$('#DoctorContentPlaceHolder_btSave').trigger('click');", _site.Html)
+        Filter("L")
+        _site.PostBack(Page & "ST", "__EVENTTARGET", "ctl00$DoctorContentPlaceHolder$RptItemDetails$ctl01$lnkEdit")
+        Assert.Equal(_site.User & "-2", _site.Value("hdnView"))
     End Sub
 
     <Fact>
