@@ -193,7 +193,6 @@ Partial Class Pharmacy_StoreRequisition
     End Sub
 
     Protected Sub RptItemDetails_ItemCommand(source As Object, e As RepeaterCommandEventArgs) Handles RptItemDetails.ItemCommand
-        Dim _genFun As New GenFunction
         Select Case e.CommandName
             Case "EditRow"
                 hdnView.Value = e.CommandArgument.ToString
