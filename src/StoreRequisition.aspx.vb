@@ -124,8 +124,7 @@ Partial Class Pharmacy_StoreRequisition
     <WebMethod()> _
     Public Shared Function PatientNoConvert(ByVal Ptno As String) As String
         Dim _PatBL As New PatientBLL()
-        Dim sPNo As String = _PatBL.PatientNumberConvert(Ptno.Trim)
-        Return sPNo
+        Return _PatBL.PatientNumberConvert(Ptno.Trim)
     End Function
 
     Protected Sub ImgPendingSearch_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles ImgPendingSearch.Click
